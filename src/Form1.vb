@@ -465,6 +465,14 @@ Handles TextBox2.Validating
 
     End Function
 
+    ''' <summary>
+    ''' Mono validates every box when the window closes, so a close from Load or after an error
+    ''' would be held by a box that was never left. Each box is validated as it is left instead.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return True
+    End Function
+
     Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox2.CheckedChanged
         If CheckBox2.Checked = True Then
             If ColorDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then

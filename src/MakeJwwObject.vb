@@ -187,8 +187,9 @@ Module MakeJwwObject
 
                             strWbuff.Append("sl " & dblWork1 & " " & dblWork4 & " " & dblWork2 & " " & dblWork5 & " " & dblWork3 & " " & dblWork6 & " " & dblWork7 & " " & dblWork8 & vbCrLf)
                         Case Else
-                            ' Other solid types move and rotate only the first point; the
-                            ' remaining values are written as stored.
+                            ' Other solid types move and rotate only the first point and turn
+                            ' the third value, their tilt in radians; the rest are written as
+                            ' stored.
                             dblWork1 = .JwcTempData.SudtSolid(intWork1).dblX1 + dbl_X + dblOffSetX
                             dblWork4 = .JwcTempData.SudtSolid(intWork1).dblY1 + dbl_Y + dblOffSetY
                             dblWork2 = .JwcTempData.SudtSolid(intWork1).dblX2
@@ -199,7 +200,7 @@ Module MakeJwwObject
                             dblWork8 = .JwcTempData.SudtSolid(intWork1).dblY4
 
                             MojiRotation(dbl_X, dbl_Y, dblWork1, dblWork4, dbl_Kakudo)
-                            .JwcTempData.SudtSolid(intWork1).dblX3 += dbl_Kakudo * Math.PI / 180
+                            dblWork3 += dbl_Kakudo * Math.PI / 180
 
                             strWbuff.Append(.JwcTempData.SudtSolid(intWork1).strSolidType & " " & dblWork1 & " " & dblWork4 & " " & dblWork2 & " " & dblWork5 & " " & dblWork3 & " " & dblWork6 & " " & dblWork7 & " " & dblWork8 & vbCrLf)
                     End Select
@@ -225,8 +226,8 @@ Module MakeJwwObject
                     End If
 
                     strWbuff.Append("pn" & .JwcTempData.Sudtten(intWork1).shtPenColor & vbCrLf)
-                    If .JwcTempData.SudtSen(intWork1).strZukeiZokusei = "z3" Then
-                        strWbuff.Append(.JwcTempData.SudtSen(intWork1).strZukeiZokusei & vbCrLf)
+                    If .JwcTempData.Sudtten(intWork1).strZukeiZokusei = "z3" Then
+                        strWbuff.Append(.JwcTempData.Sudtten(intWork1).strZukeiZokusei & vbCrLf)
                     End If
 
                     strWbuff.Append("pt " & dblWork1 & " " & dblWork4 & vbCrLf)
@@ -278,7 +279,7 @@ Module MakeJwwObject
 
                     MojiRotation(dbl_X, dbl_Y, dblWork1, dblWork4, dbl_Kakudo)
 
-                    strWbuff.Append(.JwcTempData.SudtSunpou(intWork1).SudtMoji.strType & " " & dblWork1 & " " & dblWork4 & " " & .JwcTempData.SudtSunpou(intWork1).SudtMoji.dbl_LX & " " & .JwcTempData.SudtSunpou(intWork1).SudtMoji.dbl_LY & " " & """" & .JwcTempData.SudtSunpou(intWork1).SudtMoji.strString & vbCrLf)
+                    strWbuff.Append(.JwcTempData.SudtSunpou(intWork1).SudtMoji.strMojiZokusei & " " & dblWork1 & " " & dblWork4 & " " & .JwcTempData.SudtSunpou(intWork1).SudtMoji.dbl_LX & " " & .JwcTempData.SudtSunpou(intWork1).SudtMoji.dbl_LY & " " & """" & .JwcTempData.SudtSunpou(intWork1).SudtMoji.strString & vbCrLf)
 
                     ' The "#" line closes the dimension block begun by msg.
                     strWbuff.Append("#" & vbCrLf)
@@ -482,7 +483,6 @@ Module MakeJwwObject
         Dim dblLX(1) As Double                    ' 幅・高さのデータ
         Dim dblMojiAngel As Double = 1
 
-        strWbuff.Append("cc" & intKiten & vbCrLf)
         ' CInt rounds half to even, so a type of 2.5 reads entry 2. The header width and spacing
         ' tables must have an entry at that index.
         dblLineLength = StringLenth.Moji_Wide(strText, CL.JwcTempData.SudtHeader.strHcw(CInt(dblMojiType)), CL.JwcTempData.SudtHeader.strHcd(CInt(dblMojiType)))
@@ -517,6 +517,9 @@ Module MakeJwwObject
             Case -1 ' 田の字型の座標　
             Case 0  ' そのまま
         End Select
+
+        ' Written after the mirror, which may change the base point.
+        strWbuff.Append("cc" & intKiten & vbCrLf)
 
         ' *** 回転処理 ***
         Select Case dblKakudo

@@ -464,8 +464,8 @@ Public Class jwc_tenp_read
                                     Case "cn0"
                                         If HeaderFlag = True Then
                                             ' Mid from 3 keeps everything after "cn". For example,
-                                            ' "cn0 2 3 1 2" gives "0 2 3 1 2", which Get_Text
-                                            ' splits into width, height, spacing and colour.
+                                            ' "cn0 2 3 1 2" gives "0 2 3 1 2". Get_Text takes
+                                            ' width, height, spacing and colour from cn0.
                                             JwcTempData.SudtHeader.strMojiType = VBStrings.Mid(strBuff, 3)
                                         Else
                                             JwcTempData.SudtHeader.strDefMojiType = VBStrings.Mid(strBuff, 3)
@@ -968,7 +968,7 @@ Public Class jwc_tenp_read
                         JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.dblKankaku = Val(JwcTempData.SudtHeader.strHcd(CInt(Val(JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.strType))))
                         JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.shtColor = CShort(Val(JwcTempData.SudtHeader.strHcc(CInt(Val(JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.strType)))))
                     Case Else
-                        strMojiData = Split(JwcTempData.SudtHeader.strMojiType, " ")
+                        strMojiData = JwcTempData.SudtHeader.cn0
                         JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.dblWide = Val(strMojiData(1))
                         JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.dblHight = Val(strMojiData(2))
                         JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.dblKankaku = Val(strMojiData(3))
@@ -1232,9 +1232,9 @@ Public Class jwc_tenp_read
                 JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).dblKankaku = Val(JwcTempData.SudtHeader.strHcd(CInt(Val(JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).strType))))
                 JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).shtColor = CShort(Val(JwcTempData.SudtHeader.strHcc(CInt(Val(JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).strType)))))
             Case Else
-                ' The definition is split from strMojiType. For example, "0 2 3 1 2" gives width
+                ' The definition is the last cn0 line's. For example, "cn0 2 3 1 2" gives width
                 ' 2, height 3, spacing 1 and colour 2.
-                strMojiData = Split(JwcTempData.SudtHeader.strMojiType, " ")
+                strMojiData = JwcTempData.SudtHeader.cn0
                 JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).dblWide = Val(strMojiData(1))
                 JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).dblHight = Val(strMojiData(2))
                 JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).dblKankaku = Val(strMojiData(3))

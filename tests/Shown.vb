@@ -32,9 +32,11 @@ Friend Class Shown
     ''' <summary>Runs act, answering every modal window it opens with Answer.</summary>
     Public Sub Run(act As Action)
         Dim timer As New Timer With {.Interval = 50}
+        Dim answered As New List(Of Form)
         AddHandler timer.Tick, Sub()
                                    For Each open As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If open.Modal Then
+                                       If open.Modal And Not answered.Contains(open) Then
+                                           answered.Add(open)
                                            Dim text = open.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                            Boxes.Add(If(text Is Nothing, open.Text, CStr(text.GetValue(open))))
                                            open.DialogResult = Answer
@@ -66,6 +68,8 @@ Friend Class Shown
 
     Public Sub Click(name As String)
         Run(Sub() CType(Form.Controls(name), Button).PerformClick())
+        ' Application.Exit leaves a quit message that would end the next test's message boxes.
+        Application.DoEvents()
     End Sub
 
     Public Function Output() As String
