@@ -145,16 +145,16 @@ Handles TextBox2.Validating
         x2 = gx1 + wdaikei2 + wdaikei
         y2 = gy1
         wir1 = 2 * wdaikei * PI
-        ' One scallop per scallop diameter of circumference, truncated. It must be at least 1 for
-        ' the divisions by cnt below.
-        cnt = Int(wir1 / (wdaikei2 * 2))
+        ' One scallop per pitch of circumference, truncated. It must be at least 1 for the
+        ' divisions by cnt below.
+        cnt = Int(wir1 / wpitch)
         wkakudo = wir1 / cnt
         wkakudo2 = 360 / cnt
         ' Gap left per step on the circle through the scallop centres, once every scallop diameter
         ' is taken off.
         waku = (2 * (wdaikei + wdaikei2) * PI - wdaikei2 * 2 * cnt) / cnt
         ' Radius of the arcs that join neighbouring scallops. Example: circle radius 100, scallop
-        ' radius 5 and thickness 15 give cnt 62, waku about 0.641 and wr about 5.24.
+        ' radius 5, pitch 10 and thickness 15 give cnt 62, waku about 0.641 and wr about 5.24.
         wr = (2 * PI * (wdaikei + r0) - waku * cnt) / (2 * (PI + cnt))
         ' Placing the joining arc's centre wr inside the outer edge makes that arc touch radius
         ' wdaikei + r0.

@@ -137,8 +137,9 @@ Module MakeJwwObject
                 For intWork1 = 1 To UBound(.JwcTempData.SudtSolid)
 
                     ' Written for every solid, outside the lc and lt caches used by the other
-                    ' sections.
+                    ' sections, so the colour cache is emptied for the next element.
                     strWbuff.Append("lc10 " & .JwcTempData.SudtSolid(intWork1).intPenColor & vbCrLf)
+                    strIroBake = ""
                     Select Case .JwcTempData.SudtSolid(intWork1).strSolidType
                         Case "sl2"
                             dblWork1 = .JwcTempData.SudtSolid(intWork1).dblX1 + dbl_X + dblOffSetX
@@ -279,7 +280,12 @@ Module MakeJwwObject
 
                     MojiRotation(dbl_X, dbl_Y, dblWork1, dblWork4, dbl_Kakudo)
 
-                    strWbuff.Append(.JwcTempData.SudtSunpou(intWork1).SudtMoji.strMojiZokusei & " " & dblWork1 & " " & dblWork4 & " " & .JwcTempData.SudtSunpou(intWork1).SudtMoji.dbl_LX & " " & .JwcTempData.SudtSunpou(intWork1).SudtMoji.dbl_LY & " " & """" & .JwcTempData.SudtSunpou(intWork1).SudtMoji.strString & vbCrLf)
+                    ' The direction turns about the origin, as for text.
+                    dblWork2 = .JwcTempData.SudtSunpou(intWork1).SudtMoji.dbl_LX
+                    dblWork5 = .JwcTempData.SudtSunpou(intWork1).SudtMoji.dbl_LY
+                    MojiRotation(0, 0, dblWork2, dblWork5, dbl_Kakudo)
+
+                    strWbuff.Append(.JwcTempData.SudtSunpou(intWork1).SudtMoji.strMojiZokusei & " " & dblWork1 & " " & dblWork4 & " " & dblWork2 & " " & dblWork5 & " " & """" & .JwcTempData.SudtSunpou(intWork1).SudtMoji.strString & vbCrLf)
 
                     ' The "#" line closes the dimension block begun by msg.
                     strWbuff.Append("#" & vbCrLf)
@@ -534,6 +540,7 @@ Module MakeJwwObject
         strWbuff.Append("cn" & dblMojiType & vbCrLf)
 
         strWbuff.Append("ch " & dblXp & " " & dblYp & " " & dblLX(0) & " " & dblLX(1) & " " & """" & strText & vbCrLf)
+        blnResult = True
         Return blnResult
 
     End Function

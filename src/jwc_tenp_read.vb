@@ -383,10 +383,11 @@ Public Class jwc_tenp_read
                     Case Else 'それ以外
                         Select Case strBuff.Substring(0, 2)
                             Case "lg" 'グレー省略対応
-                                ' A single token is a group name or a group selection. A line with
-                                ' a space sets protection for a numbered group.
+                                ' A name line, even one whose name holds spaces, or a single token
+                                ' names or selects a group. Any other line with a space sets
+                                ' protection for a numbered group.
                                 strBuffTemp = Split(strBuff, " ")
-                                Select Case UBound(strBuffTemp)
+                                Select Case If(VBStrings.Left(strBuff, 3) = "lgn", 0, UBound(strBuffTemp))
                                     Case 0
                                         ' The name is stored under the group number set by the
                                         ' last "lgX n" line, so a name line must follow that line.
@@ -410,7 +411,7 @@ Public Class jwc_tenp_read
 
                             Case "ly" 'レイヤー省略対応
                                 strBuffTemp = Split(strBuff, " ")
-                                Select Case UBound(strBuffTemp)
+                                Select Case If(VBStrings.Left(strBuff, 3) = "lyn", 0, UBound(strBuffTemp))
                                     Case 0
                                         If VBStrings.Left(strBuff, 3) = "lyn" Then
                                             ' The name goes under both the last group and the last
@@ -928,8 +929,9 @@ Public Class jwc_tenp_read
 
 #Region "処理"
 
-        ' LTrim keeps a leading space from producing an empty first token.
-        strbuffTemp = Split(LTrim(strbuff), " ")
+        ' LTrim keeps a leading space from producing an empty first token. A text's sixth field
+        ' keeps the rest of the line, spaces included.
+        strbuffTemp = Split(LTrim(strbuff), " ", 6)
         Select Case strType
             Case "T"
                 ' Group and layer settings are single hex digits, converted with "&h". For
@@ -977,14 +979,18 @@ Public Class jwc_tenp_read
                 End Select
 
                 JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.strMojiZokusei = strbuffTemp(0)
-                JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.strZukeiZokusei = CStr(Val(JwcTempData.SudtHeader.strZukeiType))
+                JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.strZukeiZokusei = JwcTempData.SudtHeader.strZukeiType
                 JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.intKyokusen = CInt(Val(JwcTempData.SudtHeader.intKyokusenNo))
-                JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.intKiten = CInt(Val(JwcTempData.SudtHeader.strMojiKiten))
+                If JwcTempData.SudtHeader.strMojiKiten = "" Then
+                    JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.intKiten = CInt(Val(JwcTempData.SudtHeader.strDefMojiKiten))
+                Else
+                    JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.intKiten = CInt(Val(JwcTempData.SudtHeader.strMojiKiten))
+                End If
                 JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.dblX1 = Val(strbuffTemp(1))
                 JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.dblY1 = Val(strbuffTemp(2))
                 JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.dbl_LX = Val(strbuffTemp(3))
                 JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.dbl_LY = Val(strbuffTemp(4))
-                ' Mid from 2 drops the first character of the sixth field.
+                ' Mid from 2 drops the opening quote of the sixth field.
                 JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.strString = Mid(strbuffTemp(5), 2)
             Case "L"
 
@@ -1195,8 +1201,9 @@ Public Class jwc_tenp_read
 #Region "処理"
 
         ReDim Preserve JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji) + 1)
-        ' LTrim keeps the tag at index 0.
-        strbuffTemp = Split(LTrim(strBuff), " ")
+        ' LTrim keeps the tag at index 0. The sixth field keeps the rest of the line, spaces
+        ' included.
+        strbuffTemp = Split(LTrim(strBuff), " ", 6)
 
         If JwcTempData.SudtHeader.strGlay = "" Then
             JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).shtGLayer = CShort(Val("&h" & JwcTempData.SudtHeader.strDefGlay))
@@ -1244,14 +1251,18 @@ Public Class jwc_tenp_read
 
         ' The tag, such as "ch" or "cs", is kept as the text attribute.
         JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).strMojiZokusei = strbuffTemp(0)
-        JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).strZukeiZokusei = CStr(Val(JwcTempData.SudtHeader.strZukeiType))
+        JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).strZukeiZokusei = JwcTempData.SudtHeader.strZukeiType
         JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).intKyokusen = CInt(Val(JwcTempData.SudtHeader.intKyokusenNo))
-        JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).intKiten = CInt(Val(JwcTempData.SudtHeader.strMojiKiten))
+        If JwcTempData.SudtHeader.strMojiKiten = "" Then
+            JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).intKiten = CInt(Val(JwcTempData.SudtHeader.strDefMojiKiten))
+        Else
+            JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).intKiten = CInt(Val(JwcTempData.SudtHeader.strMojiKiten))
+        End If
         JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).dblX1 = Val(strbuffTemp(1))
         JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).dblY1 = Val(strbuffTemp(2))
         JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).dbl_LX = Val(strbuffTemp(3))
         JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).dbl_LY = Val(strbuffTemp(4))
-        ' Mid from 2 drops the first character of the sixth field.
+        ' Mid from 2 drops the opening quote of the sixth field.
         JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).strString = Mid(strbuffTemp(5), 2)
 
 #End Region

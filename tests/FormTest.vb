@@ -44,11 +44,13 @@ Public Class FormTest
         s.Check("CheckBox3").Checked = True
         s.Box("TextBox4").Text = "3"
         s.Check("CheckBox4").Checked = True
+        s.Box("TextBox3").Text = "20"
         s.Click("Button1")
         Dim lines = s.Output().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal({"lc10 255", "so 0 0 130 1 0 0 6.28318530717959 100", "lw3"}, lines.Take(3))
         Dim shapes = lines.Skip(3).ToArray()
-        Assert.Equal(62 * 8, shapes.Length)
+        ' A pitch of 20 gives half the 62 scallops of the standard pitch of 10.
+        Assert.Equal(31 * 8, shapes.Length)
         For i = 0 To shapes.Length - 1 Step 2
             Assert.Equal("z1", shapes(i))
             Assert.NotEqual("z1", shapes(i + 1))

@@ -15,16 +15,16 @@ lt1
 cn0 5 6 1 7
 #
 lg2 1
-lgnGroup
+lgnGroup A
 ly3 1
-lynLayer
+lynLayer B
 lg4
 lc2
 lt2
  0 0 10 0
 ci 0 0 5
 ci 1 2 3 0 90 1 0
-ch 1 1 1 0 ""abc
+ch 1 1 1 0 ""a bc
 cn3
 ch 2 2 1 0 ""def
 lc10 255
@@ -36,7 +36,7 @@ z3
 pt 2 2
 msg
  0 0 10 0
-ch 5 1 1 0 ""10
+ch 5 1 1 0 ""10 mm
 #
 "
 
@@ -63,14 +63,14 @@ ch 5 1 1 0 ""10
         Assert.Empty(Read(Temp, old:=old).Boxes)
         With CL.JwcTempData
             Assert.Equal({"1", "2", "3", "1", "4", Nothing, "2", "2"}, {.SudtHeader.strDefGlay, .SudtHeader.strDefLay, .SudtHeader.strDefLineColor, .SudtHeader.strDefLineType, .SudtHeader.strGlay, .SudtHeader.strLay, .SudtHeader.strLineColor, .SudtHeader.strLineType})
-            Assert.Equal({"Group", "Layer"}, {.SudtHeader.strGlayName(2), .SudtHeader.strLayName(2, 3)})
+            Assert.Equal({"Group A", "Layer B"}, {.SudtHeader.strGlayName(2), .SudtHeader.strLayName(2, 3)})
             Assert.Equal({1, 1}, {.SudtHeader.intGlayProtect(2), .SudtHeader.intLayProtect(2, 3)})
             Assert.Equal({1, 2, 2, 2, 1, 1}, {UBound(.SudtSen), UBound(.SudtEnko), UBound(.SudtMoji), UBound(.SudtSolid), UBound(.SudtSunpou), UBound(.Sudtten) - 1})
             Assert.Equal({4S, 2S, 2S, 2S}, {.SudtSen(1).shtGLayer, .SudtSen(1).shtLayer, .SudtSen(1).shtPenColor, .SudtSen(1).shtType})
             Assert.Equal({1, 0}, {.SudtEnko(1).bytZenenFlag, .SudtEnko(2).bytZenenFlag})
             Assert.Equal(90.0, .SudtEnko(2).dblE_kaku)
             ' Type 0 takes its sizes and colour from the cn0 line, types 1 to 10 from the hc tables.
-            Assert.Equal({"0", "5", "6", "1", "7", "abc"}, {.SudtMoji(1).strType, CStr(.SudtMoji(1).dblWide), CStr(.SudtMoji(1).dblHight), CStr(.SudtMoji(1).dblKankaku), CStr(.SudtMoji(1).shtColor), .SudtMoji(1).strString})
+            Assert.Equal({"0", "5", "6", "1", "7", "a bc"}, {.SudtMoji(1).strType, CStr(.SudtMoji(1).dblWide), CStr(.SudtMoji(1).dblHight), CStr(.SudtMoji(1).dblKankaku), CStr(.SudtMoji(1).shtColor), .SudtMoji(1).strString})
             Assert.Equal({"3", "4", "4", "1", "3", "def"}, {.SudtMoji(2).strType, CStr(.SudtMoji(2).dblWide), CStr(.SudtMoji(2).dblHight), CStr(.SudtMoji(2).dblKankaku), CStr(.SudtMoji(2).shtColor), .SudtMoji(2).strString})
             Assert.Equal({"sl3", "so"}, {.SudtSolid(1).strSolidType, .SudtSolid(2).strSolidType})
             Assert.Equal({255, 255}, {.SudtSolid(1).intPenColor, .SudtSolid(2).intPenColor})
@@ -78,7 +78,7 @@ ch 5 1 1 0 ""10
             Assert.Equal({4S, 0S}, {.Sudtten(2).shtPenColor, .Sudtten(2).shtType})
             Assert.Equal({Nothing, "z3"}, {.Sudtten(1).strZukeiZokusei, .Sudtten(2).strZukeiZokusei})
             Assert.Equal(10.0, .SudtSunpou(1).SudtSen.dblX2)
-            Assert.Equal({"ch", "10"}, {.SudtSunpou(1).SudtMoji.strMojiZokusei, .SudtSunpou(1).SudtMoji.strString})
+            Assert.Equal({"ch", "10 mm"}, {.SudtSunpou(1).SudtMoji.strMojiZokusei, .SudtSunpou(1).SudtMoji.strString})
         End With
     End Sub
 
@@ -107,19 +107,20 @@ ch 5 1 1 0 ""10
         Assert.True(MakeJwwObject.Element_Data_Set(CL, 10, 20, 0))
         Assert.Equal({"lc2", "lt2", "10 20 20 20",
                       "ci 10 20 5", "ci 11 22 3 0 90 1 0",
-                      "cn0 5 6 1 7", "cc0", "ch 11 21 1 0 ""abc", "cn3", "cc0", "ch 12 22 1 0 ""def",
+                      "cn0 5 6 1 7", "cc0", "ch 11 21 1 0 ""a bc", "cn3", "cc0", "ch 12 22 1 0 ""def",
                       "lc10 255", "sl 10 20 11 20 11 21", "lc10 255", "so 10 20 3 1 0.5 0 6.28 2",
                       "lc4", "pn4", "pt 11 21", "pn4", "z3", "pt 12 22",
-                      "lc2", "msg", "10 20 20 20", "ch 15 21 1 0 ""10", "#"}, Written())
+                      "lc2", "msg", "10 20 20 20", "ch 15 21 1 0 ""10 mm", "#"}, Written())
     End Sub
 
     <Fact>
     Public Sub ElementDataSetTurnsAboutThePointAndAGivenTypeOrColourReplacesTheElements()
-        Read("hq" & vbLf & "cn0 2 2 0 1" & vbLf & "lc2" & vbLf & "lt1" & vbLf & "#" & vbLf & " 10 0 20 0" & vbLf & "ci 10 0 5 0 90 1 30" & vbLf & "so 10 0 3 1 0.5 0 6.28 2" & vbLf & "ch 10 0 1 0 ""a" & vbLf)
+        Read("hq" & vbLf & "cn0 2 2 0 1" & vbLf & "lc2" & vbLf & "lt1" & vbLf & "#" & vbLf & " 10 0 20 0" & vbLf & "ci 10 0 5 0 90 1 30" & vbLf & "so 10 0 3 1 0.5 0 6.28 2" & vbLf & "ch 10 0 1 0 ""a" & vbLf & "msg" & vbLf & " 0 0 10 0" & vbLf & "ch 5 1 1 0 ""10" & vbLf)
         MakeJwwObject.Element_Data_Set(CL, 0, 0, 90, 1, 0, 5, 7)
         Assert.Equal({"lt5", "lc7", "lt5", "0 11 0 21", "ci 0 11 5 0 90 1 120",
                       "cn0 2 2 0 1", "cc0", "ch 0 11 0 1 ""a",
-                      "lc10 0", "so 0 11 3 1 " & CStr(Math.Round(0.5 + Math.PI / 2, 9)) & " 0 6.28 2"}, Written())
+                      "lc10 0", "so 0 11 3 1 " & CStr(Math.Round(0.5 + Math.PI / 2, 9)) & " 0 6.28 2",
+                      "lc7", "msg", "0 1 0 11", "ch -1 6 0 1 ""10", "#"}, Written())
     End Sub
 
     <Fact>
