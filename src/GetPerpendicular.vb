@@ -15,7 +15,6 @@ Module GetPerpendicular
         Dim dblB As Double      ' 直線を表す方程式の係数B
         Dim dblC As Double      ' 直線を表す方程式の定数C
         Dim dblPerpendicular As Double  ' 点と直線の距離
-        Dim dblFuzzy As Double = 0.00001    ' 誤差
 
         ''+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         ''   直線の方程式の係数を算出(Ax + By + C = 0)

@@ -4,13 +4,11 @@ Module MakeJwwObject
     Public Function Element_Data_Set(ByVal Data As jwc_tenp_read, ByVal dbl_X As Double, ByVal dbl_Y As Double, ByVal dbl_Kakudo As Double, Optional ByVal dblOffSetX As Double = 0, Optional ByVal dblOffSetY As Double = 0, Optional ByVal intLineType As Integer = 0, Optional ByVal intLineColor As Integer = 0) As Boolean
         Dim dblWork1, dblWork2, dblWork3, dblWork4, dblWork5, dblWork6, dblWork7, dblWork8 As Double
         Dim intWork1 As Integer
-        Dim strWork1 As String
         ' Empty start values make the first element of any kind write lc and lt. The caches span
         ' all sections, so a colour shared by the last line and the first arc is not written
         ' twice.
         Dim strIroBake As String = ""
         Dim strSenkeiBake As String = ""
-        strWork1 = ""
 
         ' Types above 2 are written once up front. Types 1 and 2 appear only through the
         ' per-element changes below.
@@ -484,10 +482,8 @@ Module MakeJwwObject
                               ByVal dblYp As Double, ByVal dblKakudo As Double, ByVal strText As String, _
                               ByVal dblMojiType As Double, ByVal intKiten As Integer, Optional ByVal intMode As Integer = 0) As Boolean
 
-        Dim blnResult As Boolean
         Dim dblLineLength As Double               ' 文字線の長さ
         Dim dblLX(1) As Double                    ' 幅・高さのデータ
-        Dim dblMojiAngel As Double = 1
 
         ' CInt rounds half to even, so a type of 2.5 reads entry 2. The header width and spacing
         ' tables must have an entry at that index.
@@ -540,8 +536,7 @@ Module MakeJwwObject
         strWbuff.Append("cn" & dblMojiType & vbCrLf)
 
         strWbuff.Append("ch " & dblXp & " " & dblYp & " " & dblLX(0) & " " & dblLX(1) & " " & """" & strText & vbCrLf)
-        blnResult = True
-        Return blnResult
+        Return True
 
     End Function
 #End Region

@@ -135,8 +135,6 @@ Public Class jwc_tenp_read
         ''' here, so they carry over from an earlier read into this one.
         ''' </summary>
         Public Sub Initialize()
-            Dim cnt_Lay As Integer
-
             ' One empty column, so the first "hp" line lands in column 1.
             ReDim strHp(2, 0)
 
@@ -302,8 +300,6 @@ Public Class jwc_tenp_read
         Dim strBuffTemp() As String
         Dim ioex As System.IO.FileNotFoundException
         Dim ex As Exception
-        Dim strTempGlay As String
-        Dim strTempLay As String
         Dim intGlayNo As Integer
         Dim intLayNo As Integer
 
@@ -980,7 +976,7 @@ Public Class jwc_tenp_read
 
                 JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.strMojiZokusei = strbuffTemp(0)
                 JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.strZukeiZokusei = JwcTempData.SudtHeader.strZukeiType
-                JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.intKyokusen = CInt(Val(JwcTempData.SudtHeader.intKyokusenNo))
+                JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.intKyokusen = CInt(JwcTempData.SudtHeader.intKyokusenNo)
                 If JwcTempData.SudtHeader.strMojiKiten = "" Then
                     JwcTempData.SudtSunpou(UBound(JwcTempData.SudtSunpou)).SudtMoji.intKiten = CInt(Val(JwcTempData.SudtHeader.strDefMojiKiten))
                 Else
@@ -1252,7 +1248,7 @@ Public Class jwc_tenp_read
         ' The tag, such as "ch" or "cs", is kept as the text attribute.
         JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).strMojiZokusei = strbuffTemp(0)
         JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).strZukeiZokusei = JwcTempData.SudtHeader.strZukeiType
-        JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).intKyokusen = CInt(Val(JwcTempData.SudtHeader.intKyokusenNo))
+        JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).intKyokusen = CInt(JwcTempData.SudtHeader.intKyokusenNo)
         If JwcTempData.SudtHeader.strMojiKiten = "" Then
             JwcTempData.SudtMoji(UBound(JwcTempData.SudtMoji)).intKiten = CInt(Val(JwcTempData.SudtHeader.strDefMojiKiten))
         Else
@@ -1352,7 +1348,6 @@ Public Class jwc_tenp_read
 #Region "変数"
 
         Dim strbuffTemp() As String
-        Dim strType As String
 
 #End Region
 
