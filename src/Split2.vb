@@ -3,7 +3,7 @@ Module Split2
     ''' Split, except that a run of delimiters counts as one. A leading or trailing delimiter still
     ''' gives an empty field.
     ''' </summary>
-    Public Function b(ByVal strText As String, ByVal strDelimiter As String) As String()
+    Public Function SplitOnRuns(ByVal strText As String, ByVal strDelimiter As String) As String()
         Do While InStr(strText, strDelimiter & strDelimiter) > 0
             strText = Replace(strText, strDelimiter & strDelimiter, strDelimiter)
         Loop

@@ -517,7 +517,7 @@ Public Class jwc_tenp_read
                             Case "hcd"
                                 JwcTempData.SudtHeader.strHcd = strBuff.Split(" "c)
                             Case "hcc"
-                                JwcTempData.SudtHeader.strHcc = Split2.b(strBuff, " ")
+                                JwcTempData.SudtHeader.strHcc = Split2.SplitOnRuns(strBuff, " ")
                             Case "fil"
                                 JwcTempData.SudtHeader.strJwc_Temp_FileName = VBStrings.Mid(strBuff, 6)
                         End Select
@@ -528,7 +528,7 @@ Public Class jwc_tenp_read
                             ' Only the first three elements of the split are kept, one per row of
                             ' the new column.
                             Case "hp"
-                                JwcTempData.SudtHeader.strHp1 = Split2.b(strBuff, " ")
+                                JwcTempData.SudtHeader.strHp1 = Split2.SplitOnRuns(strBuff, " ")
                                 ' Adds one column. The UBound on the lines below then points at
                                 ' the new column.
                                 ReDim Preserve JwcTempData.SudtHeader.strHp(2, UBound(JwcTempData.SudtHeader.strHp, 2) + 1)
@@ -757,7 +757,7 @@ Public Class jwc_tenp_read
                             Case "hcd"
                                 JwcTempData.SudtHeader.strHcd = strBuff.Split(" "c)
                             Case "hcc"
-                                JwcTempData.SudtHeader.strHcc = Split2.b(strBuff, " ")
+                                JwcTempData.SudtHeader.strHcc = Split2.SplitOnRuns(strBuff, " ")
                             Case "fil"
                                 JwcTempData.SudtHeader.strJwc_Temp_FileName = VBStrings.Mid(strBuff, 6)
                             Case "cn"""
@@ -773,7 +773,7 @@ Public Class jwc_tenp_read
 
                         Select Case VBStrings.Left(strBuff, 2)
                             Case "hp"
-                                JwcTempData.SudtHeader.strHp1 = Split2.b(strBuff, " ")
+                                JwcTempData.SudtHeader.strHp1 = Split2.SplitOnRuns(strBuff, " ")
                                 ReDim Preserve JwcTempData.SudtHeader.strHp(2, UBound(JwcTempData.SudtHeader.strHp, 2) + 1)
                                 JwcTempData.SudtHeader.strHp(0, UBound(JwcTempData.SudtHeader.strHp, 2)) = JwcTempData.SudtHeader.strHp1(0)
                                 JwcTempData.SudtHeader.strHp(1, UBound(JwcTempData.SudtHeader.strHp, 2)) = JwcTempData.SudtHeader.strHp1(1)
@@ -1140,7 +1140,7 @@ Public Class jwc_tenp_read
         ReDim Preserve JwcTempData.Sudtten(UBound(JwcTempData.Sudtten) + 1) 'バッファＵＢ増
         ' Trim on both ends keeps a trailing space from adding an empty field that would change
         ' the count checked below.
-        strbuffTemp = Split2.b(Trim(strBuff), " ")
+        strbuffTemp = Split2.SplitOnRuns(Trim(strBuff), " ")
 
 
         If JwcTempData.SudtHeader.strGlay = "" Then
