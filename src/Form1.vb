@@ -130,7 +130,7 @@ Handles TextBox2.Validating
         Dim r0 As Double
         Dim x As Double
         Dim tx1, ty1, tx2, ty2, tx, ty As Double
-        Dim wir3, gwir3, tx3, ty3, wkirikaku As Double
+        Dim wir3, gx4, tx3, ty3, wkirikaku As Double
         Dim tx4, ty4 As Double
         Dim wx4, wy4, gy4 As Double
         Dim wz As String
@@ -263,9 +263,9 @@ Handles TextBox2.Validating
             tx1 = tx
             ty1 = ty
             Call Rotation.MojiRotation(gx1, gy1, tx1, ty1, wkakudo2 * max)
-            gwir3 = tx3
+            gx4 = tx3
             gy4 = ty3
-            Call Rotation.MojiRotation(gx1, gy1, gwir3, gy4, wkakudo2 * max)
+            Call Rotation.MojiRotation(gx1, gy1, gx4, gy4, wkakudo2 * max)
             wx3 = tx2
             wy3 = ty2
             Call Rotation.MojiRotation(gx1, gy1, wx3, wy3, wkakudo2 * max)
@@ -277,7 +277,7 @@ Handles TextBox2.Validating
             strWbuff.Append(" ")
             strWbuff.Append(CStr(ty1))
             strWbuff.Append(" ")
-            strWbuff.Append(CStr(gwir3))
+            strWbuff.Append(CStr(gx4))
             strWbuff.Append(" ")
             strWbuff.Append(CStr(gy4))
             strWbuff.Append(ControlChars.NewLine)
