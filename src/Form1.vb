@@ -135,7 +135,7 @@ Handles TextBox2.Validating
         Dim wx4, wy4, gy4 As Double
         Dim wz As String
 
-        gx1 = Working_Array.CL.JwcTempData.SudtEnko(1).dblX1    '   點、半径取得 
+        gx1 = Working_Array.CL.JwcTempData.SudtEnko(1).dblX1    '   点、半径取得 
         gy1 = Working_Array.CL.JwcTempData.SudtEnko(1).dblY1
         wdaikei = Working_Array.CL.JwcTempData.SudtEnko(1).dblHankei
 

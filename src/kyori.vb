@@ -1,6 +1,6 @@
 Module kyori
 
-'Скалярное расстояние dblベクトルの大きさを求めます
+'ベクトルの大きさを求めます
 '点(x1, y1)と点(x2, y2)の距離を返す
 Public Function Kyori(dblTargetX1 As Double, dblTargetY1 As Double, dblTargetX2 As Double, dblTargetY2 As Double) As Double
 
